@@ -24,7 +24,7 @@ Public Class ChangeStatus
 
 #Region "Local Variables"
 
-    Private MyPSCMObj As PSCM.PSCMWebClientClass
+    Private MyPSCMObj As PSCMWebClientClass
     'statuslist (PSCMStatusAttributeList) contains all statuses that can be chosen
     'by the user by switching channels. it is subset of mystatuslist as it contains 
     'only statuses that can be set by drop down.
@@ -107,7 +107,7 @@ Public Class ChangeStatus
 
                 ' The PSCM object is shared at application level. It is fetched again on every
                 ' request because page fields do not survive between requests.
-                MyPSCMObj = CType(Application.Item("PSCMobj"), PSCM.PSCMWebClientClass)
+                MyPSCMObj = CType(Application.Item("PSCMobj"), PSCMWebClientClass)
                 MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMDebug, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.Page_Load Start")
 
                 ' 04/01/2005
@@ -520,7 +520,7 @@ Public Class ChangeStatus
 
             ' MyPSCMObj is fetched again here because the field set in Page_Load belongs to an
             ' earlier page instance.
-            MyPSCMObj = CType(Application.Item("PSCMobj"), PSCM.PSCMWebClientClass)
+            MyPSCMObj = CType(Application.Item("PSCMobj"), PSCMWebClientClass)
             MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMDetail, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.OnSubmit Start")
             'BugId 21498 -Start
             If tbExpiryYear.Enabled = True Or tbExpiryTimeHr.Enabled = True Then

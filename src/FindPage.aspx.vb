@@ -26,7 +26,7 @@ Public Class FindPage
     'Do not delete or move it.
     Private designerPlaceholderDeclaration As System.Object
     Private PSCMobj As PSCMWebClientClass
-    Private statuslist As PSCM.PSCMStatusAttributeList
+    Private statuslist As PSCMStatusAttributeList
     Protected WithEvents tbUser As System.Web.UI.WebControls.TextBox
     Protected WithEvents ddlStatus As System.Web.UI.HtmlControls.HtmlSelect
     Protected WithEvents ddlMaxRecords As System.Web.UI.HtmlControls.HtmlSelect

@@ -8,7 +8,7 @@ Public Class LogLevelThread
     Public Sub New(ByVal PSCMobj As PSCMWebClientClass)
         logThread = New Thread(AddressOf Me.ThreadProc)
         bLog = False
-        pscmObj = PSCMobj
+        Me.pscmObj = PSCMobj
     End Sub
 
     Public Sub StartThread()

@@ -13,7 +13,7 @@ Public Class SelectUser
     ''' Taken from application state on each request that uses it, so every page shares one client
     ''' object.
     ''' </summary>
-    Dim MyPSCMObj As PSCM.PSCMWebClientClass   'COM PSCMWebClient object
+    Dim MyPSCMObj As PSCMWebClientClass   'COM PSCMWebClient object
 #Region " Web Form Designer Generated Code "
 
     'This call is required by the Web Form Designer.
@@ -37,7 +37,7 @@ Public Class SelectUser
         ' and the hidden range fields.
         If IsPostBack = False Then
             Const function_Name As String = "Default.Page_Load"
-            Dim mySearchUserList As PSCM.PSCMSearchContactList
+            Dim mySearchUserList As PSCMSearchContactList
             Dim RedirectPage As Boolean
             Dim IsLoginUserAuthenticated As Boolean
             Dim IsSearchUserListEmpty As Boolean
@@ -47,7 +47,7 @@ Public Class SelectUser
 
             Try
                 [Global].DebugCode = 301
-                MyPSCMObj = CType(Application("PSCMobj"), PSCM.PSCMWebClientClass)
+                MyPSCMObj = CType(Application("PSCMobj"), PSCMWebClientClass)
                 MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_detailed, [Global].DebugCode, StringConst.MID_SELECT_USER, function_Name & " Start")
 
 
@@ -236,7 +236,7 @@ Public Class SelectUser
     Private Sub btnPrev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPrev.Click
         Try
 
-            Dim mySearchUserList As PSCM.PSCMSearchContactList = CType(Session("searchUserList"), PSCM.PSCMSearchContactList)
+            Dim mySearchUserList As PSCMSearchContactList = CType(Session("searchUserList"), PSCMSearchContactList)
 
             'Bug 4535
             If CInt(initialNo.Value) - CInt(ddlMaxRecords.SelectedValue) <= 1 Then
@@ -260,7 +260,7 @@ Public Class SelectUser
         Try
             'Jan 07 remove Ceiling()
             'Bug 4535
-            Dim mySearchUserList As PSCM.PSCMSearchContactList = CType(Session("searchUserList"), PSCM.PSCMSearchContactList)
+            Dim mySearchUserList As PSCMSearchContactList = CType(Session("searchUserList"), PSCMSearchContactList)
 
             ' Clamps the last shown record to the list count. For example, 20 + 10 against 23
             ' results gives 23, and the first record becomes 21.
@@ -304,12 +304,12 @@ Public Class SelectUser
 
         Try
             [Global].DebugCode = 312
-            MyPSCMObj = CType(Application("PSCMobj"), PSCM.PSCMWebClientClass)
+            MyPSCMObj = CType(Application("PSCMobj"), PSCMWebClientClass)
             MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_detailed, [Global].DebugCode, StringConst.MID_SELECT_USER, function_Name & " Start")
 
-            Dim mySearchUserList As PSCM.PSCMSearchContactList
+            Dim mySearchUserList As PSCMSearchContactList
             If Not (Session("searchUserList") Is Nothing) Then
-                mySearchUserList = CType(Session("searchUserList"), PSCM.PSCMSearchContactList)
+                mySearchUserList = CType(Session("searchUserList"), PSCMSearchContactList)
                 Dim end_record_no_of_old_page As Integer
                 Dim start_record_no_of_new_page As Integer
                 Dim end_record_no_of_new_page As Integer
