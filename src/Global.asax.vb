@@ -11,7 +11,7 @@ Public Class [Global]
     Public Shared DebugCode As Integer
     Public Shared HelpPage As String
     Dim MyPSCMObj As PSCMWebClientClass
-    Dim objLogLevel As LogLevelThread
+    Shared objLogLevel As LogLevelThread
 
 #Region " Component Designer Generated Code "
 

@@ -14,7 +14,7 @@ Namespace System.DirectoryServices
 
         Public Sub New(ByVal path As String, ByVal username As String, ByVal password As String)
             entryPath = path
-            userName = username
+            Me.userName = username
             userPassword = password
         End Sub
 
