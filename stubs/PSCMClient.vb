@@ -1,7 +1,8 @@
 ' Stand-in for the presence server's client library, which the site used as a COM component.
 ' It reads contacts, status reasons and configuration from presence.xml in the folder that the
 ' PRESENCEWEB_STUBS environment variable names, keeps them in memory for the life of the process
-' (a status change lasts until restart), and writes each LogEvent as a line of presence.log there.
+' (a status change lasts until restart, or until a client is made for another folder), and writes
+' each LogEvent as a line of presence.log there.
 ' Calls answer 0 or more on success and less than 0 on failure.
 Imports System.Collections.Generic
 Imports System.Globalization
@@ -88,7 +89,7 @@ Namespace PSCM
 
         Public Sub New()
             SyncLock Lock
-                If Contacts Is Nothing Then Load()
+                If Contacts Is Nothing OrElse Folder <> Environment.GetEnvironmentVariable("PRESENCEWEB_STUBS") Then Load()
             End SyncLock
         End Sub
 
