@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
-# Builds the site and serves it at http://127.0.0.1:8080/ (or the port PRESENCEWEB_PORT names) with fastcgi-mono-server4 behind nginx,
-# both on loopback only. The stand-ins find their data in stubs/. Stop it with stop.sh.
+# Builds the site and serves it at http://127.0.0.1:8080/ (or at the port PRESENCEWEB_PORT names)
+# with fastcgi-mono-server4 behind nginx, both on loopback only. The stand-ins find their data in
+# stubs/. Stop it with stop.sh.
 set -e
 root=$(cd "$(dirname "$0")" && pwd)
 run=${PRESENCEWEB_RUN:-/tmp/presenceweb}
