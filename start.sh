@@ -7,7 +7,7 @@ root=$(cd "$(dirname "$0")" && pwd)
 run=${PRESENCEWEB_RUN:-/tmp/presenceweb}
 port=${PRESENCEWEB_PORT:-8080}
 mkdir -p "$run"
-dotnet build "$root/src/PresenceWeb.vbproj" -nologo -v quiet
+dotnet build "$root/src/PresenceWeb.vbproj" -nologo -v quiet -clp:ErrorsOnly
 cat > "$run/nginx.conf" <<CONF
 worker_processes 1;
 pid $run/nginx.pid;
