@@ -10,4 +10,4 @@ name=$(sed -n 's/.*\.RegistryKey = "\(.*\)".*/\1/p' "$here/../src/StringConst.vb
 keydir="$registry/LocalMachine/$(printf '%s' "$path" | tr 'A-Z\\' 'a-z/')"
 mkdir -p "$keydir"
 printf '<values>\n<value name="%s"\ntype="string">%s</value>\n</values>\n' "$name" "$here" > "$keydir/values.xml"
-echo "language folder registered: $here"
+echo "language folder $here registered at $keydir"
