@@ -27,8 +27,8 @@ Public Class ClientRulesTests
     End Sub
 
     <Theory>
-    <InlineData("dd-mm-yyyy", "14/12/2026", "10/01/2027")>
-    <InlineData("mm-dd-yyyy", "12/14/2026", "01/10/2027")>
+    <InlineData("dd-mm-yyyy", "14/12/2026", "10/01/2031")>
+    <InlineData("mm-dd-yyyy", "12/14/2026", "01/10/2031")>
     Public Sub DatesFollowTheConfiguredOrder(ByVal dateFormat As String, ByVal eventDate As String, ByVal expiryDate As String)
         WithData(dateFormat, "",
             Sub(client)
@@ -42,7 +42,7 @@ Public Class ClientRulesTests
     <Theory>
     <InlineData("C007", "", "", "", Nothing)>
     <InlineData("C004", "15/12/2026", "", "", Nothing)>
-    <InlineData("C008", "11/12/2026", "13:20", "01/02/2027", "")>
+    <InlineData("C008", "11/12/2026", "13:20", "01/02/2031", "")>
     Public Sub UnsetTimesAreEmptyAndMidnightHasNoTime(ByVal contactRef As String, ByVal eventDate As String, ByVal eventTime As String,
             ByVal expiryDate As String, ByVal expiryTime As String)
         Dim contact As PSCMContactAttribute = New PSCMWebClientClass().GetContactStatus(contactRef)

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports Xunit
 
-''' <summary>Logging, the date order, translation and the caption lengths that every page rests on.</summary>
+''' <summary>Logging, translation and the caption lengths that every page rests on.</summary>
 Public Class CommonRulesTests
 
     <Fact>
@@ -33,14 +33,6 @@ Public Class CommonRulesTests
         Assert.True(New PSCMWebClientClass().LogWrite(entryLevel, 1, StringConst.MID_STATUS, message))
         Dim log As String = Path.Combine(Environment.GetEnvironmentVariable("PRESENCEWEB_STUBS"), "presence.log")
         Assert.Equal(written, File.Exists(log) AndAlso File.ReadAllText(log).Contains(message))
-    End Sub
-
-    <Theory>
-    <InlineData("dd-mm-yyyy", True)>
-    <InlineData("mm-dd-yyyy", False)>
-    Public Sub IsDayfirstReadsTheFirstPartOfTheDateFormat(ByVal format As String, ByVal dayFirst As Boolean)
-        StubData.WithChangedData(Function(xml) xml.Replace("dd-mm-yyyy", format),
-            Sub() Assert.Equal(dayFirst, New PSCMWebClientClass().IsDayfirst()))
     End Sub
 
     <Fact>

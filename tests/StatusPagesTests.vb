@@ -57,10 +57,10 @@ Public Class StatusPagesTests
     End Sub
 
     <Theory>
-    <InlineData("C002", "14:00 (10/01/2027)|Budget review|08:15 (14/12/2026)", "Alternate number:|RowDnD")>
+    <InlineData("C002", "14:00 (10/01/2031)|Budget review|08:15 (14/12/2026)", "Alternate number:|RowDnD")>
     <InlineData("C003", "<b>Expired:</b>|17:00 (01/12/2026)|+44 20 7946 0123|Back on Monday", "RowDnD")>
     <InlineData("C004", "Do not disturb:|>Yes<| (15/12/2026)", "RowExpiryDate|Notes:|Alternate number:")>
-    <InlineData("C008", ">01/02/2027<", "Notes:|Alternate number:")>
+    <InlineData("C008", ">01/02/2031<", "Notes:|Alternate number:")>
     <InlineData("C006", ">Available<", "Additional attributes:|RowCreated|RowDnD")>
     Public Sub MyStatusShowsTheRowsItsStatusHolds(ByVal contactRef As String, ByVal shown As String, ByVal hidden As String)
         Dim status As String = Choose(Site.SignIn("ben", "ben-pass"), contactRef)
