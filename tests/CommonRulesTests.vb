@@ -67,13 +67,4 @@ Public Class CommonRulesTests
         End Try
     End Sub
 
-    <Theory>
-    <InlineData(Nothing, Nothing)>
-    <InlineData("", "")>
-    <InlineData("Ten chars!", "Ten ch...")>
-    <InlineData("Nine char", "Nine char")>
-    Public Sub AdjustStringLengthCutsTextOfAtLeastTheLength(ByVal text As String, ByVal expected As String)
-        Assert.Equal(expected, StringConst.AdjustStringLength(text, 10))
-    End Sub
-
 End Class

@@ -98,7 +98,6 @@ Public Class SearchTests
         Assert.DoesNotContain("name=""btnNext""", browser.Html)
     End Sub
 
-    ' Needs Status.aspx, which the colleague's-status issue writes.
     <Fact>
     Public Sub AResultOpensThatColleaguesStatus()
         Dim browser As Site = Site.SignIn("ben", "ben-pass")
@@ -156,6 +155,7 @@ Public Class SearchTests
     <InlineData("Working from home, reachable ", "Working from home, reacha...")>
     <InlineData("Maximiliana-Alexandrina-Josefa", "Maximiliana-Alexandrina-J...")>
     <InlineData("", "")>
+    <InlineData(Nothing, Nothing)>
     Public Sub ResultsCutTextOf29CharactersOrMore(ByVal text As String, ByVal shown As String)
         Assert.Equal(shown, StringConst.AdjustStringLength(text, 29))
     End Sub
