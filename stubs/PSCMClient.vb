@@ -234,18 +234,25 @@ Namespace PSCM
             End SyncLock
         End Function
 
+        ' Writes the contact's values into the caller's fields, the searched one included.
+        Private Shared Function Fill(ByVal c As Contact, ByRef contactRef As String, ByRef extension As String, ByRef login As String,
+                ByRef firstName As String, ByRef lastName As String, ByRef statusName As String) As Integer
+            contactRef = c.Ref
+            extension = c.Extension
+            login = c.Login
+            firstName = c.FirstName
+            lastName = c.LastName
+            statusName = ReasonName(c)
+            Return PSCMReturnCodes.PSCM_OK
+        End Function
+
         ' The index-th contact whose Windows login equals login, ignoring case.
         Public Function GetNextUserContact(ByVal index As Integer, ByVal login As String, ByVal callerRef As String,
                 ByRef contactRef As String, ByRef extension As String, ByRef firstName As String,
                 ByRef lastName As String, ByRef statusName As String) As Integer
             Dim c As Contact = Match(index, Function(x) String.Equals(x.Login, login, StringComparison.OrdinalIgnoreCase))
             If c Is Nothing Then Return PSCMReturnCodes.PSCM_FAIL
-            contactRef = c.Ref
-            extension = c.Extension
-            firstName = c.FirstName
-            lastName = c.LastName
-            statusName = ReasonName(c)
-            Return PSCMReturnCodes.PSCM_OK
+            Return Fill(c, contactRef, extension, login, firstName, lastName, statusName)
         End Function
 
         ' The *Start searches count their matches in the innermost index; past the last match
@@ -259,13 +266,7 @@ Namespace PSCM
                 i = -1 : j = -1
                 Return PSCMReturnCodes.PSCM_FAIL
             End If
-            login = c.Login
-            contactRef = c.Ref
-            extension = c.Extension
-            firstName = c.FirstName
-            lastName = c.LastName
-            statusName = ReasonName(c)
-            Return PSCMReturnCodes.PSCM_OK
+            Return Fill(c, contactRef, extension, login, firstName, lastName, statusName)
         End Function
 
         Public Function GetNextDNStartContact(ByRef i As Integer, ByRef j As Integer, ByRef extension As String,
@@ -277,13 +278,7 @@ Namespace PSCM
                 i = -1 : j = -1
                 Return PSCMReturnCodes.PSCM_FAIL
             End If
-            extension = c.Extension
-            contactRef = c.Ref
-            login = c.Login
-            firstName = c.FirstName
-            lastName = c.LastName
-            statusName = ReasonName(c)
-            Return PSCMReturnCodes.PSCM_OK
+            Return Fill(c, contactRef, extension, login, firstName, lastName, statusName)
         End Function
 
         Public Function GetNextStatusStartContact(ByRef i As Integer, ByRef j As Integer, ByRef statusName As String,
@@ -295,13 +290,7 @@ Namespace PSCM
                 i = -1 : j = -1
                 Return PSCMReturnCodes.PSCM_FAIL
             End If
-            statusName = ReasonName(c)
-            contactRef = c.Ref
-            extension = c.Extension
-            login = c.Login
-            firstName = c.FirstName
-            lastName = c.LastName
-            Return PSCMReturnCodes.PSCM_OK
+            Return Fill(c, contactRef, extension, login, firstName, lastName, statusName)
         End Function
 
         Public Function GetNextNameStartContact(ByRef i As Integer, ByRef j As Integer, ByRef k As Integer,
@@ -314,13 +303,7 @@ Namespace PSCM
                 i = -1 : j = -1 : k = -1
                 Return PSCMReturnCodes.PSCM_FAIL
             End If
-            firstName = c.FirstName
-            lastName = c.LastName
-            contactRef = c.Ref
-            extension = c.Extension
-            login = c.Login
-            statusName = ReasonName(c)
-            Return PSCMReturnCodes.PSCM_OK
+            Return Fill(c, contactRef, extension, login, firstName, lastName, statusName)
         End Function
 
         Public Function LogEvent(ByVal level As PSCMLogLevels, ByVal debugCode As Integer, ByVal application As PSCMClientApplications,
