@@ -23,6 +23,7 @@ http {
   include /etc/nginx/mime.types;
   server {
     listen 127.0.0.1:$port;
+    charset utf-8;
     root $root/src;
     location = / { return 302 /default.aspx; }
     location / {

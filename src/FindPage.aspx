@@ -19,7 +19,7 @@
       <tr>
         <td><%= PresenceWeb.StringConst.FIND_BY %><%= PresenceWeb.StringConst.SEARCH_DIRECTORY_NO %></td>
         <td><asp:TextBox id="tbDirectoryNo" form="frmSearch" runat="server" /></td>
-        <td><asp:Button id="btnDirectoryNo" Text="Find" form="frmSearch" OnClientClick="setCurrentbtn(this)" runat="server" /></td>
+        <td><input type="submit" id="btnDirectoryNo" name="btnDirectoryNo" value="<%= PresenceWeb.StringConst.FIND %>" form="frmSearch" onclick="setCurrentbtn(this)" /></td>
       </tr>
       <tr>
         <td><%= PresenceWeb.StringConst.FIND_BY %><%= PresenceWeb.StringConst.FIRST_NAME %></td>
@@ -29,17 +29,17 @@
       <tr>
         <td><%= PresenceWeb.StringConst.LAST_NAME %></td>
         <td><input type="text" id="tbContactLN" name="tbContactLN" form="frmSearch" /></td>
-        <td><asp:Button id="btnContactName" Text="Find" form="frmSearch" OnClientClick="setCurrentbtn(this)" runat="server" /></td>
+        <td><input type="submit" id="btnContactName" name="btnContactName" value="<%= PresenceWeb.StringConst.FIND %>" form="frmSearch" onclick="setCurrentbtn(this)" /></td>
       </tr>
       <tr>
         <td><%= PresenceWeb.StringConst.FIND_BY %><%= PresenceWeb.StringConst.SEARCH_STATUS %></td>
         <td><select id="ddlStatus" form="frmSearch" runat="server"></select></td>
-        <td><asp:Button id="btnStatus" Text="Find" form="frmSearch" OnClientClick="setCurrentbtn(this)" runat="server" /></td>
+        <td><input type="submit" id="btnStatus" name="btnStatus" value="<%= PresenceWeb.StringConst.FIND %>" form="frmSearch" onclick="setCurrentbtn(this)" /></td>
       </tr>
       <tr>
         <td><%= PresenceWeb.StringConst.FIND_BY %><%= PresenceWeb.StringConst.SEARCH_USER_HEADER %></td>
         <td><asp:TextBox id="tbUser" form="frmSearch" runat="server" /></td>
-        <td><asp:Button id="btnUser" Text="Find" form="frmSearch" OnClientClick="setCurrentbtn(this)" runat="server" /></td>
+        <td><input type="submit" id="btnUser" name="btnUser" value="<%= PresenceWeb.StringConst.FIND %>" form="frmSearch" onclick="setCurrentbtn(this)" /></td>
       </tr>
       <tr>
         <td><%= PresenceWeb.StringConst.MAX_RECORDS %></td>

@@ -29,29 +29,29 @@
       <tr id="RowExpired" runat="server">
         <td colspan="2"><%= PresenceWeb.StringConst.EXPIRED %></td>
       </tr>
-      <tr id="RowDnD" runat="server">
+      <tr id="RowDnD" EnableViewState="false" runat="server">
         <td id="td1ofDND" runat="server"><asp:Label id="LbDNDCaption" runat="server" /></td>
         <td id="td2ofDND" runat="server"><asp:Label id="LbDND" runat="server" /></td>
       </tr>
-      <tr id="RowAddAttr" runat="server">
+      <tr id="RowAddAttr" EnableViewState="false" runat="server">
         <td colspan="2"><%= PresenceWeb.StringConst.ADDITIONAL_ATTR %></td>
       </tr>
-      <tr id="RowExpiryDate" runat="server">
+      <tr id="RowExpiryDate" EnableViewState="false" runat="server">
         <td id="ColExpiryDate" runat="server"></td>
         <td><asp:Label id="LbExpiryDate" runat="server" /></td>
       </tr>
-      <tr id="RowExpiryTime" runat="server">
+      <tr id="RowExpiryTime" EnableViewState="false" runat="server">
         <td colspan="2"><%= PresenceWeb.StringConst.EXPIRY_TIME %></td>
       </tr>
-      <tr id="RowAlternateNo" runat="server">
+      <tr id="RowAlternateNo" EnableViewState="false" runat="server">
         <td><%= PresenceWeb.StringConst.ALTERNATE_NO %></td>
         <td><asp:Label id="LbAlternateNumber" runat="server" /></td>
       </tr>
-      <tr id="RowNotes" runat="server">
+      <tr id="RowNotes" EnableViewState="false" runat="server">
         <td><%= PresenceWeb.StringConst.NOTES %></td>
         <td><asp:Label id="LbNotes" runat="server" /></td>
       </tr>
-      <tr id="RowCreated" runat="server">
+      <tr id="RowCreated" EnableViewState="false" runat="server">
         <td><%= PresenceWeb.StringConst.CREATED %></td>
         <td><asp:Label id="LbCreatedTime" runat="server" /></td>
       </tr>

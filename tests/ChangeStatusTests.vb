@@ -76,9 +76,9 @@ Public Class ChangeStatusTests
 
     <Fact>
     Public Sub RefreshShowsTheColleaguesChangedStatus()
-        Submit("OUT", "20", "01", NextYear, "10", "30", "2299", "Before")
+        Submit("AVL", "", "", "", "", "", "", "")
         Dim anna As Site = Site.SignIn("anna", "anna-pass")
-        Assert.Contains(">Before<", anna.Get("Status.aspx?cRef=C009"))
+        Assert.Contains(">Available<", anna.Get("Status.aspx?cRef=C009"))
         Submit("MTG", "", "", "", "", "", "", "After")
         anna.PostBack("btnRefresh", "Refresh")
         Assert.Contains("Dana's Status", anna.Html)

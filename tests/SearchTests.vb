@@ -50,6 +50,14 @@ Public Class SearchTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub FindButtonsShowTheTranslatedFindCaption()
+        Dim html As String = Site.SignIn("ben", "ben-pass").Get("FindPage.aspx")
+        For Each name As String In {"btnDirectoryNo", "btnContactName", "btnStatus", "btnUser"}
+            Assert.Matches("name=""" & name & """ value=""Suchen""", html)
+        Next
+    End Sub
+
     ' The name search leaves out the cut to 29 characters that the other searches make.
     <Theory>
     <InlineData("btnDirectoryNo", "tbDirectoryNo", "210", "ddlMaxRecords", "20", "C002 C003 C004 C005 C006 C007 C008")>

@@ -12,6 +12,13 @@ Public Class SignInTests
     End Sub
 
     <Fact>
+    Public Sub PagesAreSentAsUtf8()
+        Using client As New System.Net.Http.HttpClient()
+            Assert.Equal("utf-8", client.GetAsync(Site.Root & "login.aspx").Result.Content.Headers.ContentType.CharSet)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SignInSetsTheTicketAndTheLoginCookieAndGoesOnToDefault()
         Dim browser As Site = Site.SignIn("ben", "ben-pass")
         Dim cookies As System.Net.CookieCollection = browser.Cookies.GetCookies(New Uri(Site.Root))

@@ -73,6 +73,14 @@ Public Class StatusPagesTests
     End Sub
 
     <Fact>
+    Public Sub HelpInTheMenuOpensTheHelpOfMyStatus()
+        Dim anna As Site = Site.SignIn("anna", "anna-pass")
+        Dim help As String = System.Text.RegularExpressions.Regex.Match(anna.Html, "<a id=""lnkHelp"" href=""([^""]*)"">Help</a>").Groups(1).Value
+        Assert.Equal("My_Status.htm", help)
+        Assert.Contains("<title>Help: My Status</title>", anna.Get(help))
+    End Sub
+
+    <Fact>
     Public Sub ColleagueStatusShowsItsDoNotDisturbInRedWithRefresh()
         Dim html As String = Site.SignIn("anna", "anna-pass").Get("Status.aspx?cRef=C004")
         Assert.Contains("Ben's Status", html)
