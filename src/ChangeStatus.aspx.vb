@@ -245,7 +245,7 @@ Public Class ChangeStatus
                 Try
                     If Not MyPSCMObj Is Nothing Then
                         MyPSCMObj.Exception_Msg = "ChangeStatus"
-                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMError, [Global].DebugCode, Asc(StringConst.MID_CHANGE_STATUS), "ChangeStatus.Page_Load Exception " & ex.Message.ToString)
+                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMError, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.Page_Load Exception " & ex.Message.ToString)
                     End If
                 Catch myEx As Exception
                 Finally
@@ -533,6 +533,7 @@ Public Class ChangeStatus
             'BugId 21498-End
 
             [Global].DebugCode = 606
+            GoForward = False
             If tbExpiryTimeHr.Text.Length > 0 Then
                 xHr = CInt(tbExpiryTimeHr.Text)
             End If
@@ -576,15 +577,18 @@ Public Class ChangeStatus
                 Pday = 1
             End If
             ' New Date throws when the parts do not form a real date and time, for example month
-            ' 13, 31/02 or hour 25. CInt above also throws on non-numeric text. The Catch logs and
-            ' rethrows, but the Finally still runs first and sets the error label.
+            ' 13, 31/02 or hour 25. CInt above also throws on non-numeric text. GoForward is still
+            ' False then, so the Catch logs without rethrowing and the Finally shows the invalid
+            ' date message.
             Expirydate = New Date(Pyear, Pmonth, Pday, xHr, xMin, 0)
+            GoForward = True
 
             [Global].DebugCode = 607
             ' The past check only applies when something was typed. For example, with only the
             ' time boxes enabled, 09:30 entered and the clock at 10:00, the expiry is today 09:30,
-            ' which is in the past, so nothing is saved.
-            If Expirydate < Now() And fStatusInvalidDateTime Then
+            ' which is in the past, so nothing is saved. A date without a time is checked against
+            ' today's date, so today itself is accepted.
+            If Expirydate < If(tbExpiryTimeHr.Text.Length = 0 And tbExpiryTimeMin.Text.Length = 0, Today, Now()) And fStatusInvalidDateTime Then
                 GoForward = False
             ElseIf ValidExt Then
                 [Global].DebugCode = 608 'changestatus changed to setstatus
@@ -602,12 +606,12 @@ Public Class ChangeStatus
             Try
                 If Not (MyPSCMObj Is Nothing) Then
                     MyPSCMObj.Exception_Msg = "ChangeStatus"
-                    MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMError, [Global].DebugCode, Asc(StringConst.MID_CHANGE_STATUS), "ChangeStatus.OnSubmit Exception " & ex.Message.ToString)
+                    MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMError, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.OnSubmit Exception " & ex.Message.ToString)
                 End If
             Catch myEx As Exception
             Finally
             End Try
-            Throw
+            If GoForward Then Throw
 
         Finally
             ' The outcome is chosen here from Submitdone, GoForward and ValidExt. A bad date gives

@@ -133,7 +133,7 @@ Public Class FindPage
                     If Not PSCMobj Is Nothing Then
                         ' Set entry point
                         PSCMobj.Exception_Msg = "FindPage"
-                        PSCMobj.LogWrite(CType(PSCMLogLevels.LT_ERROR, Integer), [Global].DebugCode, Asc(StringConst.MID_FINDPAGE), _
+                        PSCMobj.LogWrite(CType(PSCMLogLevels.LT_ERROR, Integer), [Global].DebugCode, StringConst.MID_FINDPAGE, _
                           "FindPage.Page_Load Exception " + CStr(lexc.Message.ToString()))
                     End If
                 Catch oexc As Exception

@@ -64,7 +64,8 @@ Public Class [Global]
             DebugCode = 2
             MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.pscmLogNotice, DebugCode, StringConst.MID_GLOBAL_FILE, "Application Start: Successfully create PSCM Cleint")
         Catch ex As Exception
-
+            If Not MyPSCMObj Is Nothing Then MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.Exception, DebugCode, StringConst.MID_GLOBAL_FILE, ex.ToString)
+            Throw
         End Try
 
     End Sub

@@ -41,10 +41,11 @@ Public Class PSCMStatusAttributeList
             Next
         Catch ex As Exception
         End Try
+        Return -1
 
     End Function
 
-    Public Function Remove(ByVal Item As PSCMContactAttribute) As Boolean
+    Public Function Remove(ByVal Item As PSCMStatusAttribute) As Boolean
         Try
             List.Remove(Item)
             Return True

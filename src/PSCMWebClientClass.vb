@@ -27,7 +27,7 @@ Public Class PSCMWebClientClass
 
             DebugCode = 22
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, ex.Message.ToString())
         End Try
     End Sub
 
@@ -83,7 +83,7 @@ Public Class PSCMWebClientClass
                     Expirytds, objContact.AlternateNumber)
                 DebugCode = 24
                 If retVal < 0 Then
-                    LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "Failure return by LookupContactStatus Contact Reference = " & contactref)
+                    LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "Failure return by LookupContactStatus Contact Reference = " & contactref)
                     Exit Function
                 End If
                 If retVal >= 0 Then
@@ -171,7 +171,7 @@ Public Class PSCMWebClientClass
 
             End If
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), ex.Message)
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, ex.Message)
             Return Nothing
         End Try
     End Function
@@ -232,10 +232,10 @@ Public Class PSCMWebClientClass
 
                             statusListObj.Add(statusObj)
                         Else
-                            LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.GetStatuses Status Ref " & statusObj.StatusRef & "Status Name " & statusObj.DisplayName)
+                            LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.GetStatuses Status Ref " & statusObj.StatusRef & "Status Name " & statusObj.DisplayName)
                         End If
                     Else
-                        LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.GetStatuses Status Ref " & statusObj.StatusRef & "Status Name " & statusObj.DisplayName)
+                        LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.GetStatuses Status Ref " & statusObj.StatusRef & "Status Name " & statusObj.DisplayName)
                         go_on = False
                     End If
 
@@ -244,7 +244,7 @@ Public Class PSCMWebClientClass
                 Return statusListObj
             End If
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.GetStatuses Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.GetStatuses Exception " & ex.Message.ToString())
         End Try
 
     End Function
@@ -280,7 +280,7 @@ Public Class PSCMWebClientClass
                 Return True
             End If
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.IsDayfirst Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.IsDayfirst Exception " & ex.Message.ToString())
             Return True
         End Try
     End Function
@@ -306,11 +306,11 @@ Public Class PSCMWebClientClass
                 LogWrite(PSCMLogLevels.ComponentInfoDebug, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SetStatus")
                 Return True
             Else
-                LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SetStatus: Component Return fail contact reference =" & contactRefParm)
+                LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SetStatus: Component Return fail contact reference =" & contactRefParm)
                 Return False
             End If
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SetStatus Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SetStatus Exception " & ex.Message.ToString())
         End Try
     End Function
 
@@ -357,7 +357,7 @@ Public Class PSCMWebClientClass
                         SearchObj.Contactlastname, SearchObj.ContactStatus)
 
                 If retVal < 0 Then
-                    LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByUser: index=" & j.ToString & " Component Return=" & retVal.ToString())
+                    LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUser: index=" & j.ToString & " Component Return=" & retVal.ToString())
                     startIndex = prevIndex
                     Exit Do
                 End If
@@ -384,7 +384,7 @@ Public Class PSCMWebClientClass
             Return SearchListObj
 
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByUser Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUser Exception " & ex.Message.ToString())
         End Try
 
     End Function
@@ -441,7 +441,7 @@ Public Class PSCMWebClientClass
                             SearchListObj.Add(SearchObj)
                             LogWrite(PSCMLogLevels.ComponentInfoDebug, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByNameStart Contact Ref= " & SearchObj.ContactRef)
                         Else
-                            LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByNameStart: index i=" & i.ToString & " j=" & j.ToString & " k=" & k.ToString & " Component Return=" & retVal.ToString)
+                            LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByNameStart: index i=" & i.ToString & " j=" & j.ToString & " k=" & k.ToString & " Component Return=" & retVal.ToString)
                         End If
                     Loop While k <> -1
                 Loop While j <> -1
@@ -449,7 +449,7 @@ Public Class PSCMWebClientClass
             DebugCode = 44
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByNameStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByNameStart Exception " & ex.Message.ToString())
         End Try
     End Function
     Public Function SearchByDNStart(ByVal contactRefParm As String, ByVal searchValueParm As String) As PSCMSearchContactList
@@ -497,7 +497,7 @@ Public Class PSCMWebClientClass
                         SearchListObj.Add(SearchObj)
                         LogWrite(PSCMLogLevels.ComponentInfoDebug, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByDNStart Contact DN= " & SearchObj.ContactDN)
                     Else
-                        LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByDNStart : index i=" & i.ToString & " j=" & j.ToString & " Component Return=" & retVal.ToString)
+                        LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByDNStart : index i=" & i.ToString & " j=" & j.ToString & " Component Return=" & retVal.ToString)
                     End If
 
                 Loop While j <> -1
@@ -505,7 +505,7 @@ Public Class PSCMWebClientClass
             DebugCode = 35
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByDNStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByDNStart Exception " & ex.Message.ToString())
         End Try
     End Function
 
@@ -553,7 +553,7 @@ Public Class PSCMWebClientClass
                         SearchListObj.Add(SearchObj)
                         LogWrite(PSCMLogLevels.ComponentInfoDebug, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByStatusStart Contact Status= " & SearchObj.ContactStatus)
                     Else
-                        LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByStatusStart : index i=" & i.ToString & " j=" & j.ToString & " Component Return=" & retVal.ToString)
+                        LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByStatusStart : index i=" & i.ToString & " j=" & j.ToString & " Component Return=" & retVal.ToString)
                     End If
 
                 Loop While j <> -1
@@ -561,7 +561,7 @@ Public Class PSCMWebClientClass
             DebugCode = 38
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByStatusStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByStatusStart Exception " & ex.Message.ToString())
         End Try
     End Function
 
@@ -590,7 +590,7 @@ Public Class PSCMWebClientClass
                 If retVal >= 0 Then
                     Extension = Nothing
                     EventTds = Nothing
-                    retVal = PSCMobj.LookupContactStatus(SearchObj.ContactRef.Trim, Extension, Extension, Extension, _
+                    PSCMobj.LookupContactStatus(SearchObj.ContactRef.Trim, Extension, Extension, Extension, _
                                 EventTds, Extension, Extension, SearchObj.DND, _
                                 EventTds, SearchObj.AlternateNO)
 
@@ -603,13 +603,13 @@ Public Class PSCMWebClientClass
                     SearchListObj.Add(SearchObj)
                     LogWrite(PSCMLogLevels.ComponentInfoDebug, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart Windows login= " & SearchObj.ContactDomainUser)
                 Else
-                    LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByUserStart : index i=" & j.ToString & " Component Return=" & retVal.ToString)
+                    LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart : index i=" & j.ToString & " Component Return=" & retVal.ToString)
                 End If
 
             Loop While retVal >= 0
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByUserStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart Exception " & ex.Message.ToString())
         End Try
     End Function
     Public Function SearchByUserStart(ByVal contactRefParm As String, ByVal searchValueParm As String) As PSCMSearchContactList
@@ -655,7 +655,7 @@ Public Class PSCMWebClientClass
                         SearchListObj.Add(SearchObj)
                         LogWrite(PSCMLogLevels.ComponentInfoDebug, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart Windows login= " & SearchObj.ContactDomainUser)
                     Else
-                        LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByUserStart : index i=" & i.ToString & " j=" & j.ToString & " Component Return=" & retVal.ToString)
+                        LogWrite(PSCMLogLevels.ComponentErrorInfo, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart : index i=" & i.ToString & " j=" & j.ToString & " Component Return=" & retVal.ToString)
                     End If
 
                 Loop While j <> -1
@@ -664,7 +664,7 @@ Public Class PSCMWebClientClass
             DebugCode = 47
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, CStr(Asc(MID_PSCM_MODULE)), "PSCMWebClientClass.SearchByUserStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart Exception " & ex.Message.ToString())
         End Try
     End Function
     ''' <summary>

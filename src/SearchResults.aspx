@@ -28,11 +28,21 @@
         <asp:TemplateColumn>
           <ItemTemplate><img src='<%# Eval("StatusImage") %>' alt="" /></ItemTemplate>
         </asp:TemplateColumn>
-        <asp:HyperLinkColumn DataTextField="Contactfirstname" DataNavigateUrlField="ContactRef" DataNavigateUrlFormatString="Status.aspx?cRef={0}" />
-        <asp:HyperLinkColumn DataTextField="Contactlastname" DataNavigateUrlField="ContactRef" DataNavigateUrlFormatString="Status.aspx?cRef={0}" />
-        <asp:BoundColumn DataField="ContactDomainUser" />
-        <asp:BoundColumn DataField="ContactDN" />
-        <asp:BoundColumn DataField="ContactStatus" />
+        <asp:TemplateColumn>
+          <ItemTemplate><a href="Status.aspx?cRef=<%# System.Web.HttpUtility.HtmlEncode(Eval("ContactRef")) %>"><%# System.Web.HttpUtility.HtmlEncode(Eval("Contactfirstname")) %></a></ItemTemplate>
+        </asp:TemplateColumn>
+        <asp:TemplateColumn>
+          <ItemTemplate><a href="Status.aspx?cRef=<%# System.Web.HttpUtility.HtmlEncode(Eval("ContactRef")) %>"><%# System.Web.HttpUtility.HtmlEncode(Eval("Contactlastname")) %></a></ItemTemplate>
+        </asp:TemplateColumn>
+        <asp:TemplateColumn>
+          <ItemTemplate><%# System.Web.HttpUtility.HtmlEncode(Eval("ContactDomainUser")) %></ItemTemplate>
+        </asp:TemplateColumn>
+        <asp:TemplateColumn>
+          <ItemTemplate><%# System.Web.HttpUtility.HtmlEncode(Eval("ContactDN")) %></ItemTemplate>
+        </asp:TemplateColumn>
+        <asp:TemplateColumn>
+          <ItemTemplate><%# System.Web.HttpUtility.HtmlEncode(Eval("ContactStatus")) %></ItemTemplate>
+        </asp:TemplateColumn>
       </Columns>
     </asp:DataGrid>
     <asp:Label id="lbResultFound" Visible="False" runat="server" />

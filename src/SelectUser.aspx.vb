@@ -166,7 +166,7 @@ Public Class SelectUser
                 Try
                     If Not (MyPSCMObj Is Nothing) Then
                         MyPSCMObj.Exception_Msg = "Default"
-                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_error, [Global].DebugCode, Asc(StringConst.MID_SELECT_USER), function_Name & " Exception " & ex.Message.ToString())
+                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_error, [Global].DebugCode, StringConst.MID_SELECT_USER, function_Name & " Exception " & ex.Message.ToString())
                     End If
                 Catch exc As Exception
                 End Try
@@ -372,7 +372,7 @@ Public Class SelectUser
             Try
                 If Not (MyPSCMObj Is Nothing) Then
                     MyPSCMObj.Exception_Msg = "Default"
-                    MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_error, [Global].DebugCode, Asc(StringConst.MID_SELECT_USER), function_Name & " Exception " & ex.Message.ToString())
+                    MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_error, [Global].DebugCode, StringConst.MID_SELECT_USER, function_Name & " Exception " & ex.Message.ToString())
                 End If
             Catch exc As Exception
             End Try

@@ -117,7 +117,7 @@ Public Class Status
                 Try
                     If Not PSCMobj Is Nothing Then
                         PSCMobj.Exception_Msg = "Status"
-                        PSCMobj.LogWrite(PSCM.PSCMLogLevels.Error, [Global].DebugCode, Asc(StringConst.MID_STATUS),
+                        PSCMobj.LogWrite(PSCM.PSCMLogLevels.Error, [Global].DebugCode, StringConst.MID_STATUS,
                             "Status.Page_Load Exception " & exc.Message.ToString)
                     End If
                 Catch exc2 As System.Exception
@@ -138,7 +138,7 @@ Public Class Status
         Dim boldFont As String = ""
         Dim endFont As String = ""
         If IsMypage Then
-            LbUserName.Text = StringConst.WELCOME & " " & contattr.firstname
+            LbUserName.Text = StringConst.WELCOME & " " & Server.HtmlEncode(contattr.firstname)
             LbStatusOf.Text = StringConst.YOUR & " " & StringConst.PRESENT_STATUS
             LbDNDCaption.Text = StringConst.DO_NOT_DISTURB & ":"
             If contattr.DND.ToLower = "yes" Then
@@ -149,8 +149,8 @@ Public Class Status
 
             RefreshRow.Visible = False
         Else
-            LbUserName.Text = contattr.firstname & "'s " & StringConst.STATUS
-            LbStatusOf.Text = contattr.firstname & "'s " & StringConst.PRESENT_STATUS
+            LbUserName.Text = Server.HtmlEncode(contattr.firstname) & "'s " & StringConst.STATUS
+            LbStatusOf.Text = Server.HtmlEncode(contattr.firstname) & "'s " & StringConst.PRESENT_STATUS
             RefreshRow.Visible = True
             If contattr.DND.ToLower = "yes" Then
                 LbDNDCaption.Text = StringConst.DO_NOT_DISTURB.ToUpper & " " & StringConst.IS_SET.ToUpper
@@ -165,9 +165,9 @@ Public Class Status
             td1ofDND.ColSpan = 2
         End If
 
-        LbFullname.Text = contattr.fullname
-        LbExtension.Text = contattr.Extension
-        LbPresenceStatus.Text = contattr.PresenceStatus
+        LbFullname.Text = Server.HtmlEncode(contattr.fullname)
+        LbExtension.Text = Server.HtmlEncode(contattr.Extension)
+        LbPresenceStatus.Text = Server.HtmlEncode(contattr.PresenceStatus)
 
         If contattr.PresenceStatus.ToLower = "available" Then
             RowAddAttr.Visible = False
@@ -218,8 +218,8 @@ Public Class Status
         End If
         LbExpiryDate.Text = LbExpiryDate.Text & endFont
 
-        LbAlternateNumber.Text = contattr.AlternateNumber
-        LbNotes.Text = contattr.Notes
+        LbAlternateNumber.Text = Server.HtmlEncode(contattr.AlternateNumber)
+        LbNotes.Text = Server.HtmlEncode(contattr.Notes)
         LbCreatedTime.Text = contattr.EventTime & " " & StringConst.OPENING_BRACE & contattr.EventDate & StringConst.CLOSING_BRACE
     End Sub
 
@@ -253,7 +253,7 @@ Public Class Status
             Try
                 If Not PSCMobj Is Nothing Then
                     PSCMobj.Exception_Msg = "Status"
-                    PSCMobj.LogWrite(PSCM.PSCMLogLevels.Error, [Global].DebugCode, Asc(StringConst.MID_STATUS),
+                    PSCMobj.LogWrite(PSCM.PSCMLogLevels.Error, [Global].DebugCode, StringConst.MID_STATUS,
                         "Status.btnRefresh_Click Exception " & exc.Message.ToString)
                 End If
             Catch exc2 As System.Exception

@@ -219,7 +219,7 @@ Public Class StringConst
         End If
 
         If FIND.Length > 6 Then
-            FIND = FIND.Substring(0, 4) + "..."
+            FIND = FIND.Substring(0, 3) + "..."
         End If
         ' Over 14 characters the label becomes 10 characters plus "...", which is 13.
         If MAX_RECORDS.Length > 14 Then

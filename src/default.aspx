@@ -36,11 +36,17 @@
           <ItemTemplate><img src="<%# Eval("StatusImage") %>" alt="" /></ItemTemplate>
         </asp:TemplateColumn>
         <asp:TemplateColumn>
-          <ItemTemplate><a href="#" onclick="return chooseContact('<%# Eval("ContactRef") %>');"><%# Eval("Contactfirstname") %></a></ItemTemplate>
+          <ItemTemplate><a href="#" onclick="return chooseContact('<%# Eval("ContactRef") %>');"><%# System.Web.HttpUtility.HtmlEncode(Eval("Contactfirstname")) %></a></ItemTemplate>
         </asp:TemplateColumn>
-        <asp:BoundColumn DataField="Contactlastname" />
-        <asp:BoundColumn DataField="ContactDN" />
-        <asp:BoundColumn DataField="ContactStatus" />
+        <asp:TemplateColumn>
+          <ItemTemplate><%# System.Web.HttpUtility.HtmlEncode(Eval("Contactlastname")) %></ItemTemplate>
+        </asp:TemplateColumn>
+        <asp:TemplateColumn>
+          <ItemTemplate><%# System.Web.HttpUtility.HtmlEncode(Eval("ContactDN")) %></ItemTemplate>
+        </asp:TemplateColumn>
+        <asp:TemplateColumn>
+          <ItemTemplate><%# System.Web.HttpUtility.HtmlEncode(Eval("ContactStatus")) %></ItemTemplate>
+        </asp:TemplateColumn>
       </Columns>
     </asp:DataGrid>
     <p>

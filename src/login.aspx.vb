@@ -79,18 +79,18 @@ Public Class login
                 Else
                     userName = tbUserID.Text
                 End If
-                If tbDomainName.Text.Length > 1 Then domainName = tbDomainName.Text
+                If tbDomainName.Text.Length > 0 Then domainName = tbDomainName.Text
                 If domainName Is Nothing Then
                     lbIvalid.Text = StringConst.INVALID_CREDENTIALS ' Unknown User Name and Password or insufficient privilege
                     lbIvalid.Visible = True
                     Exit Sub
                 End If
                 [Global].DebugCode = 1200
-                If myldapAuth.IsAuthenticated(StringConst.LDAP + domainName, domainName, userName, tbPassword.Text) Then
+                If myldapAuth.IsAuthenticated(StringConst.LDAP + MyPSCMObj.GetDefaultDomain, domainName, userName, tbPassword.Text) Then
                     Dim myTicket As System.Web.Security.FormsAuthenticationTicket
                     Dim strEncrypt As String = ""
                     Dim myCookie As HttpCookie
-                    myTicket = New System.Web.Security.FormsAuthenticationTicket(1, userName, System.DateTime.Now, System.DateTime.Now.AddMinutes(1), False, strEncrypt)
+                    myTicket = New System.Web.Security.FormsAuthenticationTicket(1, userName, System.DateTime.Now, System.DateTime.Now.AddMinutes(Session.Timeout), False, strEncrypt)
                     strEncrypt = FormsAuthentication.Encrypt(myTicket)
                     myCookie = New HttpCookie(System.Web.Security.FormsAuthentication.FormsCookieName, strEncrypt)
                     Response.Cookies.Add(myCookie)

@@ -68,10 +68,19 @@ Public Class ChangeStatusTests
         Assert.DoesNotContain("Not saved", dana.Get("Status.aspx"))
     End Sub
 
+    <Theory>
+    <InlineData("01", "abcd")>
+    <InlineData("13", "")>
+    Public Sub DateThatIsNoRealDateShowsTheInvalidDateMessage(ByVal month As String, ByVal year As String)
+        Dim html As String = Submit("MTG", "01", month, If(year = "", NextYear, year), "10", "00", "", "").Html
+        Assert.Contains("The expiry date and time cannot be less than the current date and time.", html)
+    End Sub
+
     <Fact>
-    Public Sub YearThatIsNoNumberEndsOnTheErrorPageNamingChangeStatus()
-        Dim html As String = Submit("MTG", "01", "01", "abcd", "10", "00", "", "").Html
-        Assert.Contains("An unknown error occured on following page: ChangeStatus", html)
+    Public Sub TodayWithoutATimeIsAcceptedAsExpiry()
+        Dim html As String = Submit("MTG", Date.Today.Day.ToString(), Date.Today.Month.ToString(), Date.Today.Year.ToString(), "", "", "", "Until tonight").Html
+        Assert.Contains("Welcome Dana", html)
+        Assert.Contains(">Until tonight<", html)
     End Sub
 
     <Fact>
@@ -79,11 +88,11 @@ Public Class ChangeStatusTests
         Submit("AVL", "", "", "", "", "", "", "")
         Dim anna As Site = Site.SignIn("anna", "anna-pass")
         Assert.Contains(">Available<", anna.Get("Status.aspx?cRef=C009"))
-        Submit("MTG", "", "", "", "", "", "", "After")
+        Submit("MTG", "", "", "", "", "", "", "R&D after")
         anna.PostBack("btnRefresh", "Refresh")
         Assert.Contains("Dana's Status", anna.Html)
         Assert.Contains(">In a meeting<", anna.Html)
-        Assert.Contains(">After<", anna.Html)
+        Assert.Contains(">R&amp;D after<", anna.Html)
     End Sub
 
 End Class

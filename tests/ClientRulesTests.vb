@@ -78,6 +78,7 @@ Public Class ClientRulesTests
         Dim statuses As PSCMStatusAttributeList = client.GetStatuses(65)
         Assert.Equal({"AVL", "MTG", "OUT", "DND", "HOM"}, statuses.Cast(Of PSCMStatusAttribute).Select(Function(s) s.StatusRef))
         Assert.Equal("Working from home, reachable on mobile".Length, client.MaxStatusLength)
+        Assert.Equal(-1, statuses.GetItemIndex("Retired reason"))
     End Sub
 
     <Theory>

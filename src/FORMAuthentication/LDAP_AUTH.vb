@@ -65,12 +65,14 @@ Public Class LDAP_AUTH
             servertimeout = 101
             status = NetServerEnum(0, servertimeout, libuff, prefmitlen, entriesread, totalentries, SV_TYPE_DOMAIN_CTRL, Nothing, 0)
             If (status = 0) Then
+                Dim bufstart As Integer = libuff
                 For i = 0 To entriesread - 1
                     ptr = New IntPtr(libuff)
                     buf = CType(Marshal.PtrToStructure(ptr, GetType(Computer_info_101)), Computer_info_101)
                     libuff = libuff + Len(buf)
                     domainctrl = (buf.Name)
                 Next
+                NetApiBufferFree(bufstart)
                 Return domainctrl
             Else
                 GetDomainCtrl = "NULL"
