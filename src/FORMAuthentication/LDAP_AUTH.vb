@@ -53,22 +53,22 @@ Public Class LDAP_AUTH
         Dim libuff As Integer
         Dim entriesread, totalentries As Integer
         Dim ptr As IntPtr
-        Dim buf As Computer_info_101
+        Dim buf As SERVER_INFO_101
         Dim i As Integer
         Dim status As Integer
-        Dim prefmitlen, servertimeout As Integer
+        Dim prefmaxlen, level As Integer
         Dim domainctrl As String
 
         Try
             domainctrl = "NULL"
-            prefmitlen = -1
-            servertimeout = 101
-            status = NetServerEnum(0, servertimeout, libuff, prefmitlen, entriesread, totalentries, SV_TYPE_DOMAIN_CTRL, Nothing, 0)
+            prefmaxlen = -1
+            level = 101
+            status = NetServerEnum(0, level, libuff, prefmaxlen, entriesread, totalentries, SV_TYPE_DOMAIN_CTRL, Nothing, 0)
             If (status = 0) Then
                 Dim bufstart As Integer = libuff
                 For i = 0 To entriesread - 1
                     ptr = New IntPtr(libuff)
-                    buf = CType(Marshal.PtrToStructure(ptr, GetType(Computer_info_101)), Computer_info_101)
+                    buf = CType(Marshal.PtrToStructure(ptr, GetType(SERVER_INFO_101)), SERVER_INFO_101)
                     libuff = libuff + Len(buf)
                     domainctrl = (buf.Name)
                 Next

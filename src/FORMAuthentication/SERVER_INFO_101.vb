@@ -6,7 +6,7 @@ Namespace FORMAuthentication
     ''' The SERVER_INFO_101 record that NetServerEnum fills at level 101 for each server found.
     ''' </summary>
     <StructLayout(LayoutKind.Sequential)> _
-    Public Structure Computer_info_101
+    Public Structure SERVER_INFO_101
         Public PlatformId As Integer
         <MarshalAs(UnmanagedType.LPWStr)> Public Name As String
         Public VersionMajor As Integer
