@@ -43,10 +43,10 @@ Public Class SearchResult
         Dim prevIndex As Integer
         Dim DoLogout As Boolean
         Dim AllSearch As Boolean
-        Dim SkipLoad As Boolean
+        Dim IsLogin As Boolean
 
         If Not IsPostBack Then
-            SkipLoad = True
+            IsLogin = True
             DoLogout = False
             Try
                 AllSearch = False
@@ -63,24 +63,24 @@ Public Class SearchResult
 
                 If Not (Application("AuthMode") Is Nothing) And String.Compare(CType(Application("AuthMode"), String), "Forms", True) = 0 Then
                     If (Session.Item("userName") = "" And (User.Identity.IsAuthenticated = False)) Then
-                        SkipLoad = False
+                        IsLogin = False
                         DoLogout = False
                         MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.DebugWarn, [Global].DebugCode, StringConst.MID_SEARCH_RESULT, "SearchResult.Page_Load: Session.Item(userName)=Nothing, IsAuthenticated=False, IsLogin=False, AuthMode=" & CType(Application("AuthMode"), String))
                     ElseIf (Session.Item("userName") = "" And (User.Identity.IsAuthenticated = True)) Then
-                        SkipLoad = False
+                        IsLogin = False
                         DoLogout = True
                         MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.DebugWarn, [Global].DebugCode, StringConst.MID_SEARCH_RESULT, "SearchResult.Page_Load: Session.Item(userName)=Nothing, IsAuthenticated=True, AuthUser=" & User.Identity.Name & ", DoLogout=True, AuthMode=" & CType(Application("AuthMode"), String))
                     End If
                 Else
                     'Session expired
                     If (Session.Item("userName") = "") Then
-                        SkipLoad = False
+                        IsLogin = False
                         DoLogout = True
                         MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.DebugWarn, [Global].DebugCode, StringConst.MID_SEARCH_RESULT, "SearchResult.Page_Load: Session.Item(userName)=Nothing, IsAuthenticated=True, AuthUser=" & User.Identity.Name & ", DoLogout=True, AuthMode=" & CType(Application("AuthMode"), String))
                     End If
                 End If
 
-                If SkipLoad Then
+                If IsLogin Then
                     Session.Add("SearchOldPageSize", ddlMaxRecords.SelectedValue)
                     Session.Add("searchField", "0")
                     Session.Add("searchValue", Nothing)
@@ -232,7 +232,7 @@ Public Class SearchResult
                 If DoLogout Then
                     Server.Transfer("logout.aspx")
                 Else
-                    If SkipLoad = False Then
+                    If IsLogin = False Then
                         Server.Transfer("login.aspx")
                     End If
                 End If
