@@ -310,10 +310,9 @@ Public Class SelectUser
             Dim mySearchUserList As PSCMSearchContactList
             If Not (Session("searchUserList") Is Nothing) Then
                 mySearchUserList = CType(Session("searchUserList"), PSCMSearchContactList)
-                Dim end_record_no_of_old_page As Integer
-                Dim start_record_no_of_new_page As Integer
-                Dim end_record_no_of_new_page As Integer
-                Dim new_page_no As Integer
+                Dim start_record_no_of_old_page As Integer
+                Dim new_page_index As Integer
+                Dim new_page_count As Integer
 
                 ' The range is recalculated only when the index is unchanged, which is the
                 ' page-size change. Prev and Next pass index ±1 and set the range themselves.
@@ -323,37 +322,37 @@ Public Class SelectUser
                     ' Together with the next check this gives the page count. CInt rounds, so a
                     ' positive remainder adds a page: 23/10 gives 2 then 3, 27/10 gives 3 with no
                     ' remainder, and 20/10 gives 2.
-                    new_page_no = CInt(mySearchUserList.Count / CInt(ddlMaxRecords.SelectedValue))
+                    new_page_count = CInt(mySearchUserList.Count / CInt(ddlMaxRecords.SelectedValue))
 
 
-                    If (mySearchUserList.Count - new_page_no * CInt(ddlMaxRecords.SelectedValue)) > 0 Then
-                        new_page_no += 1
+                    If (mySearchUserList.Count - new_page_count * CInt(ddlMaxRecords.SelectedValue)) > 0 Then
+                        new_page_count += 1
                     End If
 
-                    ' Despite the name, this is the 1-based first record of the current page at
-                    ' the old size. For example, old size 10 on page index 2 gives 21.
-                    end_record_no_of_old_page = CInt(Session("DefaultOldPageSize")) * currentindex + 1
+                    ' The 1-based first record of the current page at the old size. For example,
+                    ' old size 10 on page index 2 gives 21.
+                    start_record_no_of_old_page = CInt(Session("DefaultOldPageSize")) * currentindex + 1
 
                     ' Finds the new page index that contains that record. For 21 at size 25, CInt
                     ' gives 1 and 25 - 21 >= 0 lowers it to index 0. At size 5, CInt gives 4 and
                     ' 20 - 21 < 0 keeps index 4, which covers 21 - 25.
-                    currentindex = CInt(end_record_no_of_old_page / CInt(ddlMaxRecords.SelectedValue))
+                    currentindex = CInt(start_record_no_of_old_page / CInt(ddlMaxRecords.SelectedValue))
 
 
-                    If (currentindex * CInt(ddlMaxRecords.SelectedValue) - end_record_no_of_old_page) >= 0 Then
+                    If (currentindex * CInt(ddlMaxRecords.SelectedValue) - start_record_no_of_old_page) >= 0 Then
                         currentindex -= 1
                     End If
 
-                    start_record_no_of_new_page = currentindex
+                    new_page_index = currentindex
 
                     ' If the new page reaches the end, it is the last page. Its first record is
                     ' (pages - 1) * size + 1, for example 21 for 23 results at size 10.
-                    If (start_record_no_of_new_page + 1) * CInt(ddlMaxRecords.SelectedValue) >= mySearchUserList.Count Then
+                    If (new_page_index + 1) * CInt(ddlMaxRecords.SelectedValue) >= mySearchUserList.Count Then
                         lastNo.Value = mySearchUserList.Count.ToString()
-                        initialNo.Value = mySearchUserList.Count - (mySearchUserList.Count - 1 - (new_page_no - 1) * CInt(ddlMaxRecords.SelectedValue))
+                        initialNo.Value = mySearchUserList.Count - (mySearchUserList.Count - 1 - (new_page_count - 1) * CInt(ddlMaxRecords.SelectedValue))
                     Else
-                        lastNo.Value = (start_record_no_of_new_page + 1) * CInt(ddlMaxRecords.SelectedValue)
-                        initialNo.Value = (start_record_no_of_new_page + 1) * CInt(ddlMaxRecords.SelectedValue) + 1 - CInt(ddlMaxRecords.SelectedValue)
+                        lastNo.Value = (new_page_index + 1) * CInt(ddlMaxRecords.SelectedValue)
+                        initialNo.Value = (new_page_index + 1) * CInt(ddlMaxRecords.SelectedValue) + 1 - CInt(ddlMaxRecords.SelectedValue)
                     End If
                 End If
 
