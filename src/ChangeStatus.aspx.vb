@@ -288,8 +288,6 @@ Public Class ChangeStatus
         'expirytime/expirydate/defaultnumber/freeformattext fields are either invisible(78),
         'visible but non-editable(82) or visible and editable(79/up for grabs)
 
-        Dim backcolor As System.Drawing.Color
-
         'if expired date is either invisible(78) or visible but non-editable (82)
         If CStr(StatusObjParm.bExpiryDate) = "78" Then
             tbExpiryDayMonth.Enabled = False

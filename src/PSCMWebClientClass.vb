@@ -37,10 +37,8 @@ Public Class PSCMWebClientClass
     ''' </summary>
     Public Function GetLogLevel() As Integer
         Dim Log_Level As String
-        Dim loglevel As Integer
         PSCMobj.GetConfigurationProperty(PSCMConfigProperties.PSCMConfigLoglevel, Log_Level)
-        loglevel = CType(Log_Level, Integer)
-        Return loglevel
+        Return CType(Log_Level, Integer)
     End Function
 
     ''' <summary>

@@ -308,8 +308,6 @@ Public Class StringConst
     ''' which is 9. A shortened result is always one character shorter than Length.
     ''' </summary>
     Public Shared Function AdjustStringLength(ByVal Key As String, ByVal Length As Integer)
-        Dim lcKey As String
-
         ' Or evaluates both sides, but this does not throw for Nothing, because VB string
         ' comparison treats Nothing as equal to "".
         If Key Is Nothing Or Key = "" Then
@@ -321,8 +319,7 @@ Public Class StringConst
         ' characters long is also shortened. For text that reaches this line, a Length below 4
         ' gives Substring a negative count, which throws ArgumentOutOfRangeException.
         If Key.Length >= Length Then
-            lcKey = Key.Substring(0, Length - 4) + "..."
-            AdjustStringLength = lcKey
+            AdjustStringLength = Key.Substring(0, Length - 4) + "..."
             Exit Function
         Else
             AdjustStringLength = Key

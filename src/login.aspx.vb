@@ -69,7 +69,6 @@ Public Class login
         Try
             If (Not (Application.Item("DomainCtrl") = "NULL")) Then
                 Dim myldapAuth As New PresenceWeb.FORMAuthentication.LDAP_AUTH
-                Dim mycolor As New System.Drawing.Color
                 Dim domainName As String
                 Dim userName As String
                 Dim UsernameSTR() As String = tbUserID.Text.Split("\/".ToCharArray)
