@@ -245,7 +245,7 @@ Public Class ChangeStatus
                 Try
                     If Not MyPSCMObj Is Nothing Then
                         MyPSCMObj.Exception_Msg = "ChangeStatus"
-                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMError, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.Page_Load Exception " & ex.Message.ToString)
+                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMError, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.Page_Load Exception " & ex.Message)
                     End If
                 Catch myEx As Exception
                 Finally
@@ -604,7 +604,7 @@ Public Class ChangeStatus
             Try
                 If Not (MyPSCMObj Is Nothing) Then
                     MyPSCMObj.Exception_Msg = "ChangeStatus"
-                    MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMError, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.OnSubmit Exception " & ex.Message.ToString)
+                    MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMError, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.OnSubmit Exception " & ex.Message)
                 End If
             Catch myEx As Exception
             Finally
@@ -655,11 +655,11 @@ Public Class ChangeStatus
                 myexist = True
                 Exit Try
             End If
-            For i As Integer = 0 To CStr(ext).Length - 1 Step 1
-                If (Not (IsNumeric(CStr(ext).Chars(i)))) Then
+            For i As Integer = 0 To ext.Length - 1 Step 1
+                If (Not (IsNumeric(ext.Chars(i)))) Then
                     Dim myextExist As Boolean = False
                     For myCount As Integer = 0 To extChar.Length - 1 Step 1
-                        If CStr(ext).Chars(i) = extChar(myCount) Then
+                        If ext.Chars(i) = extChar(myCount) Then
                             myextExist = True
                             Exit For
                         End If

@@ -61,7 +61,7 @@ Public Class FindPage
 
                 ' Get an instance of PSCMWebClient object from Application state
                 PSCMobj = CType(Application("PSCMobj"), PSCMWebClientClass)
-                PSCMobj.LogWrite(CType(PSCMLogLevels.LT_DEVELOPER1, Integer), [Global].DebugCode, StringConst.MID_FINDPAGE, "FindPage.Page_Load Start")
+                PSCMobj.LogWrite(PSCMLogLevels.LT_DEVELOPER1, [Global].DebugCode, StringConst.MID_FINDPAGE, "FindPage.Page_Load Start")
 
                 ' Check the authentication mode
                 If Not Application("AuthMode") Is Nothing And String.Compare(CStr(Application("AuthMode")), "Forms", True) = 0 Then
@@ -74,7 +74,7 @@ Public Class FindPage
                         ' forms ticket goes to login.
                         IsLogin = False ' Will forward to login page
                         DoLogout = False
-                        PSCMobj.LogWrite(CType(PSCMLogLevels.LT_DEVELOPER3, Integer), [Global].DebugCode, StringConst.MID_FINDPAGE, "FindPage.Page_Load: Session.Item(userName)=Nothing, " & _
+                        PSCMobj.LogWrite(PSCMLogLevels.LT_DEVELOPER3, [Global].DebugCode, StringConst.MID_FINDPAGE, "FindPage.Page_Load: Session.Item(userName)=Nothing, " & _
                         "IsAuthenticated=False, IsLogin=False, AuthMode=" & CStr(Application("AuthMode")))
 
                         ' Authenticated, but OpsConsole not logged in
@@ -83,7 +83,7 @@ Public Class FindPage
                         ' A valid forms ticket without a session name goes to logout, not login.
                         IsLogin = False
                         DoLogout = True ' Will forward to logout page
-                        PSCMobj.LogWrite(CType(PSCMLogLevels.LT_DEVELOPER3, Integer), [Global].DebugCode, StringConst.MID_FINDPAGE, "FindPage.Page_Load: Session.Item(userName)=Nothing, " & _
+                        PSCMobj.LogWrite(PSCMLogLevels.LT_DEVELOPER3, [Global].DebugCode, StringConst.MID_FINDPAGE, "FindPage.Page_Load: Session.Item(userName)=Nothing, " & _
                               "IsAuthenticated=True, AuthUser=" & User.Identity.Name & ", DoLogout=True, AuthMode=" & CStr(Application("AuthMode")))
                     End If
 
@@ -95,7 +95,7 @@ Public Class FindPage
                     ' user, so only logout is offered.
                     IsLogin = False
                     DoLogout = True ' Will forward to logout page
-                    PSCMobj.LogWrite(CType(PSCMLogLevels.LT_DEVELOPER3, Integer), [Global].DebugCode, StringConst.MID_FINDPAGE, "FindPage.Page_Load: Session.Item(userName)=Nothing, " & _
+                    PSCMobj.LogWrite(PSCMLogLevels.LT_DEVELOPER3, [Global].DebugCode, StringConst.MID_FINDPAGE, "FindPage.Page_Load: Session.Item(userName)=Nothing, " & _
                       "IsAuthenticated=True, AuthUser=" & User.Identity.Name & ", DoLogout=True, AuthMode=" & CStr(Application("AuthMode")))
                 End If
 
@@ -133,8 +133,8 @@ Public Class FindPage
                     If Not PSCMobj Is Nothing Then
                         ' Set entry point
                         PSCMobj.Exception_Msg = "FindPage"
-                        PSCMobj.LogWrite(CType(PSCMLogLevels.LT_ERROR, Integer), [Global].DebugCode, StringConst.MID_FINDPAGE, _
-                          "FindPage.Page_Load Exception " + CStr(lexc.Message.ToString()))
+                        PSCMobj.LogWrite(PSCMLogLevels.LT_ERROR, [Global].DebugCode, StringConst.MID_FINDPAGE, _
+                          "FindPage.Page_Load Exception " + lexc.Message)
                     End If
                 Catch oexc As Exception
                 End Try

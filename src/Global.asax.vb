@@ -109,7 +109,7 @@ Public Class [Global]
             If AuthenticationTicket Is Nothing Then Exit Sub
 
             'construct a custom identity object using the data in the authentication ticket
-            Dim arrRoles() As String = AuthenticationTicket.UserData.Split(New Char() {CType("|", Char)})
+            Dim arrRoles() As String = AuthenticationTicket.UserData.Split(New Char() {"|"c})
 
             Dim Identity As New System.Security.Principal.GenericIdentity(AuthenticationTicket.Name, "LDAP_AUTH")
             Dim principal As New System.Security.Principal.GenericPrincipal(Identity, arrRoles)

@@ -27,7 +27,7 @@ Public Class PSCMWebClientClass
 
             DebugCode = 22
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, ex.Message)
         End Try
     End Sub
 
@@ -242,7 +242,7 @@ Public Class PSCMWebClientClass
                 Return statusListObj
             End If
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.GetStatuses Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.GetStatuses Exception " & ex.Message)
         End Try
 
     End Function
@@ -278,7 +278,7 @@ Public Class PSCMWebClientClass
                 Return True
             End If
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.IsDayfirst Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.IsDayfirst Exception " & ex.Message)
             Return True
         End Try
     End Function
@@ -308,7 +308,7 @@ Public Class PSCMWebClientClass
                 Return False
             End If
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SetStatus Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SetStatus Exception " & ex.Message)
         End Try
     End Function
 
@@ -382,7 +382,7 @@ Public Class PSCMWebClientClass
             Return SearchListObj
 
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUser Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUser Exception " & ex.Message)
         End Try
 
     End Function
@@ -447,7 +447,7 @@ Public Class PSCMWebClientClass
             DebugCode = 44
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByNameStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByNameStart Exception " & ex.Message)
         End Try
     End Function
     Public Function SearchByDNStart(ByVal contactRefParm As String, ByVal searchValueParm As String) As PSCMSearchContactList
@@ -503,7 +503,7 @@ Public Class PSCMWebClientClass
             DebugCode = 35
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByDNStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByDNStart Exception " & ex.Message)
         End Try
     End Function
 
@@ -559,7 +559,7 @@ Public Class PSCMWebClientClass
             DebugCode = 38
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByStatusStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByStatusStart Exception " & ex.Message)
         End Try
     End Function
 
@@ -607,7 +607,7 @@ Public Class PSCMWebClientClass
             Loop While retVal >= 0
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart Exception " & ex.Message)
         End Try
     End Function
     Public Function SearchByUserStart(ByVal contactRefParm As String, ByVal searchValueParm As String) As PSCMSearchContactList
@@ -662,7 +662,7 @@ Public Class PSCMWebClientClass
             DebugCode = 47
             Return SearchListObj
         Catch ex As Exception
-            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart Exception " & ex.Message.ToString())
+            LogWrite(PSCMLogLevels.Exception, DebugCode, MID_PSCM_MODULE, "PSCMWebClientClass.SearchByUserStart Exception " & ex.Message)
         End Try
     End Function
     ''' <summary>

@@ -222,7 +222,7 @@ Public Class SearchResult
                 Try
                     If Not MyPSCMObj Is Nothing Then
                         MyPSCMObj.Exception_Msg = "SearchResults"
-                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.DebugError, [Global].DebugCode, StringConst.MID_SEARCH_RESULT, "SearchResults.Page_Load Exception " & ex.Message.ToString)
+                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.DebugError, [Global].DebugCode, StringConst.MID_SEARCH_RESULT, "SearchResults.Page_Load Exception " & ex.Message)
                     End If
                 Catch
                 End Try

@@ -166,7 +166,7 @@ Public Class SelectUser
                 Try
                     If Not (MyPSCMObj Is Nothing) Then
                         MyPSCMObj.Exception_Msg = "Default"
-                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_error, [Global].DebugCode, StringConst.MID_SELECT_USER, function_Name & " Exception " & ex.Message.ToString())
+                        MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_error, [Global].DebugCode, StringConst.MID_SELECT_USER, function_Name & " Exception " & ex.Message)
                     End If
                 Catch exc As Exception
                 End Try
@@ -371,7 +371,7 @@ Public Class SelectUser
             Try
                 If Not (MyPSCMObj Is Nothing) Then
                     MyPSCMObj.Exception_Msg = "Default"
-                    MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_error, [Global].DebugCode, StringConst.MID_SELECT_USER, function_Name & " Exception " & ex.Message.ToString())
+                    MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.log_error, [Global].DebugCode, StringConst.MID_SELECT_USER, function_Name & " Exception " & ex.Message)
                 End If
             Catch exc As Exception
             End Try

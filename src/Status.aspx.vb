@@ -47,14 +47,14 @@ Public Class Status
                 If Not Application.Item("AuthMode") Is Nothing And
                         String.Compare(CType(Application.Item("AuthMode"), String), "Forms", True) = 0 Then
                     If (Session.Item("userName") = "") And
-                            CBool(User.Identity.IsAuthenticated = False) Then
+                            User.Identity.IsAuthenticated = False Then
                         IsLogin = False
                         DoLogout = False
                         PSCMobj.LogWrite(PSCM.PSCMLogLevels.Info, [Global].DebugCode, StringConst.MID_STATUS,
                             "Status.Page_Load: Session.Item(userName)=Nothing, IsAuthenticated=False, " &
                             "IsLogin=False, AuthMode=" & CType(Application.Item("AuthMode"), String))
                     ElseIf (Session.Item("userName") = "") And
-                        CBool(User.Identity.IsAuthenticated = True) Then
+                        User.Identity.IsAuthenticated = True Then
                         IsLogin = False
                         DoLogout = True
                         PSCMobj.LogWrite(PSCM.PSCMLogLevels.Info, [Global].DebugCode, StringConst.MID_STATUS,
@@ -118,7 +118,7 @@ Public Class Status
                     If Not PSCMobj Is Nothing Then
                         PSCMobj.Exception_Msg = "Status"
                         PSCMobj.LogWrite(PSCM.PSCMLogLevels.Error, [Global].DebugCode, StringConst.MID_STATUS,
-                            "Status.Page_Load Exception " & exc.Message.ToString)
+                            "Status.Page_Load Exception " & exc.Message)
                     End If
                 Catch exc2 As System.Exception
 
@@ -254,7 +254,7 @@ Public Class Status
                 If Not PSCMobj Is Nothing Then
                     PSCMobj.Exception_Msg = "Status"
                     PSCMobj.LogWrite(PSCM.PSCMLogLevels.Error, [Global].DebugCode, StringConst.MID_STATUS,
-                        "Status.btnRefresh_Click Exception " & exc.Message.ToString)
+                        "Status.btnRefresh_Click Exception " & exc.Message)
                 End If
             Catch exc2 As System.Exception
 
