@@ -371,9 +371,9 @@ Public Class PSCMWebClientClass
                 ' Unlike the other searches, this overload does no status lookup, so the image
                 ' only tells "Available" apart from any other status.
                 If String.Compare(SearchObj.ContactStatus, "Available", True) = 0 Then
-                    SearchObj.StatusImage = "images/OnHook.gif"
+                    SearchObj.StatusImage = ON_HOOK_IMG
                 Else
-                    SearchObj.StatusImage = "images/PresenceSet.gif"
+                    SearchObj.StatusImage = PRESENCE_SET_IMG
                 End If
 
                 SearchListObj.Add(SearchObj)
@@ -675,23 +675,23 @@ Public Class PSCMWebClientClass
         Try
             If SearchObj.AlternateNO <> Nothing Then
                 If String.Compare(SearchObj.ContactStatus, "Available", True) <> 0 And SearchObj.AlternateNO.Length > 0 And SearchObj.DND <> "78" Then
-                    Return "images/PresenceDNDAlternateNo.gif"
+                    Return PRESENCE_DND_ALT_NO_IMG
                 ElseIf String.Compare(SearchObj.ContactStatus, "Available", True) <> 0 And SearchObj.AlternateNO.Length > 0 Then
-                    Return "images/PresenceAlternateNo.gif"
+                    Return PRESENCE_ALT_NO_IMG
                 ElseIf String.Compare(SearchObj.ContactStatus, "Available", True) <> 0 And SearchObj.DND <> "78" Then
-                    Return "images/PresenceDND.gif"
+                    Return PRESENCE_DND_IMG
                 ElseIf String.Compare(SearchObj.ContactStatus, "Available", True) <> 0 Then
-                    Return "images/PresenceSet.gif"
+                    Return PRESENCE_SET_IMG
                 Else
-                    Return "images/OnHook.gif"
+                    Return ON_HOOK_IMG
                 End If
             Else
                 If String.Compare(SearchObj.ContactStatus, "Available", True) <> 0 And SearchObj.DND <> "78" Then
-                    Return "images/PresenceDND.gif"
+                    Return PRESENCE_DND_IMG
                 ElseIf String.Compare(SearchObj.ContactStatus, "Available", True) <> 0 Then
-                    Return "images/PresenceSet.gif"
+                    Return PRESENCE_SET_IMG
                 Else
-                    Return "images/OnHook.gif"
+                    Return ON_HOOK_IMG
                 End If
             End If
 
