@@ -313,11 +313,11 @@ Public Class ChangeStatus
             'if status does not contain expiry date then current date is set to current status
             If StatusObjParm.ExpiryMonth Is Nothing Then
                 If hvDateFormat.Value = "m" Then
-                    tbExpiryDayMonth.Text = SetValue(Now.Month)
-                    tbExpiryMonthDay.Text = SetValue(Now.Day)
+                    tbExpiryDayMonth.Text = PadTwoDigits(Now.Month)
+                    tbExpiryMonthDay.Text = PadTwoDigits(Now.Day)
                 Else
-                    tbExpiryDayMonth.Text = SetValue(Now.Day)
-                    tbExpiryMonthDay.Text = SetValue(Now.Month)
+                    tbExpiryDayMonth.Text = PadTwoDigits(Now.Day)
+                    tbExpiryMonthDay.Text = PadTwoDigits(Now.Month)
                 End If
                 tbExpiryYear.Text = Now.Year.ToString
             Else
@@ -370,8 +370,8 @@ Public Class ChangeStatus
             ' With no stored expiry time, the current hour and minute are pre-filled. An empty
             ' stored time shows 00:00, and any other value shows the stored hour and minute.
             If StatusObjParm.ExpiryTime Is Nothing Then
-                tbExpiryTimeHr.Text = SetValue(Now.Hour)
-                tbExpiryTimeMin.Text = SetValue(Now.Minute)
+                tbExpiryTimeHr.Text = PadTwoDigits(Now.Hour)
+                tbExpiryTimeMin.Text = PadTwoDigits(Now.Minute)
             Else
                 If StatusObjParm.ExpiryTime = "" Then
                     tbExpiryTimeHr.Text = "00"
@@ -473,12 +473,12 @@ Public Class ChangeStatus
 #End Region
 
 
-#Region "SetValue Method"
+#Region "PadTwoDigits Method"
     ''' <summary>
-    ''' SetValue pads 0 to 9 to two digits; for example 5 gives "05" and 12 gives "12". Negative
+    ''' PadTwoDigits pads 0 to 9 to two digits; for example 5 gives "05" and 12 gives "12". Negative
     ''' values are not padded.
     ''' </summary>
-    Private Function SetValue(ByVal val As Integer) As String
+    Private Function PadTwoDigits(ByVal val As Integer) As String
         If val >= 0 And val <= 9 Then
             Return ("0" & val.ToString)
         Else

@@ -94,12 +94,12 @@ Public Class PSCMWebClientClass
                     objContact.ExpiresToday = False
                     If DateFormatType = True Then
                         ' Date format is dd/mm/yy
-                        objContact.EventDate = SetValue(StatusTds.Day) & "/" & SetValue(StatusTds.Month) & "/" & SetValue(StatusTds.Year)
-                        objContact.ExpiryDate = SetValue(Expirytds.Day) & "/" & SetValue(Expirytds.Month) & "/" & SetValue(Expirytds.Year)
+                        objContact.EventDate = PadTwoDigits(StatusTds.Day) & "/" & PadTwoDigits(StatusTds.Month) & "/" & PadTwoDigits(StatusTds.Year)
+                        objContact.ExpiryDate = PadTwoDigits(Expirytds.Day) & "/" & PadTwoDigits(Expirytds.Month) & "/" & PadTwoDigits(Expirytds.Year)
                     Else
                         ' Date format is mm/dd/yy
-                        objContact.EventDate = SetValue(StatusTds.Month) & "/" & SetValue(StatusTds.Day) & "/" & SetValue(StatusTds.Year)
-                        objContact.ExpiryDate = SetValue(Expirytds.Month) & "/" & SetValue(Expirytds.Day) & "/" & SetValue(Expirytds.Year)
+                        objContact.EventDate = PadTwoDigits(StatusTds.Month) & "/" & PadTwoDigits(StatusTds.Day) & "/" & PadTwoDigits(StatusTds.Year)
+                        objContact.ExpiryDate = PadTwoDigits(Expirytds.Month) & "/" & PadTwoDigits(Expirytds.Day) & "/" & PadTwoDigits(Expirytds.Year)
                     End If
 
                     ' Exactly midnight is taken to mean no time was set, so a status stamped at
@@ -107,7 +107,7 @@ Public Class PSCMWebClientClass
                     If StatusTds.Hour = 0 And StatusTds.Minute = 0 Then
                         objContact.EventTime = ""
                     Else
-                        objContact.EventTime = SetValue(StatusTds.Hour) & ":" & SetValue(StatusTds.Minute)
+                        objContact.EventTime = PadTwoDigits(StatusTds.Hour) & ":" & PadTwoDigits(StatusTds.Minute)
                     End If
 
                     ' 30 December 1899 is the OLE Automation zero date, which marks an unset
@@ -130,18 +130,18 @@ Public Class PSCMWebClientClass
                         End If
 
 
-                        objContact.ExpiryDay = SetValue(Expirytds.Day)
-                        objContact.ExpiryMonth = SetValue(Expirytds.Month)
-                        objContact.ExpiryYear = SetValue(Expirytds.Year)
+                        objContact.ExpiryDay = PadTwoDigits(Expirytds.Day)
+                        objContact.ExpiryMonth = PadTwoDigits(Expirytds.Month)
+                        objContact.ExpiryYear = PadTwoDigits(Expirytds.Year)
 
                         If Expirytds.Hour = 0 And Expirytds.Minute = 0 Then
                             objContact.ExpiryTime = ""
                             objContact.ExpiryHr = ""
                             objContact.ExpiryMin = ""
                         Else
-                            objContact.ExpiryTime = SetValue(Expirytds.Hour) & ":" & SetValue(Expirytds.Minute)
-                            objContact.ExpiryHr = SetValue(Expirytds.Hour)
-                            objContact.ExpiryMin = SetValue(Expirytds.Minute)
+                            objContact.ExpiryTime = PadTwoDigits(Expirytds.Hour) & ":" & PadTwoDigits(Expirytds.Minute)
+                            objContact.ExpiryHr = PadTwoDigits(Expirytds.Hour)
+                            objContact.ExpiryMin = PadTwoDigits(Expirytds.Minute)
                         End If
                     End If
 
@@ -177,7 +177,7 @@ Public Class PSCMWebClientClass
     ''' Pads 0 to 9 to two digits: 5 gives "05", 12 gives "12", 2024 gives "2024". Negative values
     ''' are not padded. Years keep all four digits, so 7 March 2024 day-first reads "07/03/2024".
     ''' </summary>
-    Private Function SetValue(ByVal val As Integer) As String
+    Private Function PadTwoDigits(ByVal val As Integer) As String
         If val >= 0 And val <= 9 Then
             Return "0" + val.ToString
         Else
