@@ -110,7 +110,6 @@ Public Class ChangeStatus
                 MyPSCMObj = CType(Application.Item("PSCMobj"), PSCMWebClientClass)
                 MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMDebug, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.Page_Load Start")
 
-                ' 04/01/2005
                 ' In case of Forms Authentication this probes if the User has really logged in or not.
                 ' Session.Item("userName")=nothing happens when the session expires or the user closes the browse and its session
                 ' has died at the server.
@@ -520,7 +519,6 @@ Public Class ChangeStatus
             ' earlier page instance.
             MyPSCMObj = CType(Application.Item("PSCMobj"), PSCMWebClientClass)
             MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.PSCMDetail, [Global].DebugCode, StringConst.MID_CHANGE_STATUS, "ChangeStatus.OnSubmit Start")
-            'BugId 21498 -Start
             If tbExpiryYear.Enabled = True Or tbExpiryTimeHr.Enabled = True Then
                 ' The date starts from today whenever the date or time boxes are enabled. A time
                 ' typed without a date therefore means that time today, not on 1/1/0001.
@@ -528,7 +526,6 @@ Public Class ChangeStatus
                 Pmonth = Now.Month
                 Pday = Now.Day
             End If
-            'BugId 21498-End
 
             [Global].DebugCode = 606
             GoForward = False
@@ -641,7 +638,6 @@ Public Class ChangeStatus
     ''' </summary>
     Private Function IsValidExtension(ByVal ext As String) As Boolean
         Dim myexist As Boolean = False
-        ' 02/25/2005
         ' In order to prevent SQL Insertion attacks, the contact's extension
         ' is validated here. Caution: In case server side validation gets out
 

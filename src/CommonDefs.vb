@@ -12,14 +12,12 @@ Public Module CommonDefs
     Public Const PRESENCE_DND_IMG As String = "images/PresenceDND.gif"
     Public Const PRESENCE_DND_ALT_NO_IMG As String = "images/PresenceDNDAlternateNo.gif"
 
-    ' Bug 4295
     Public Function ToLower(ByVal str As String) As String
         ' Return strings to lower case
         Return (str.ToLower())
     End Function
 
 
-    'Bug 4741
     Public Function GetConfigurationSectionAttribute(ByVal sSection As String, ByVal sAttribute As String, ByVal sConfigFilePath As String) As String
 
         Dim xmlConfigFile As XmlDocument

@@ -73,7 +73,6 @@ Public Class SelectUser
                     [Global].DebugCode = 302
                     ' A fresh search starts both paging indexes at zero.
                     Session.Add("nextUserIndex", 0)
-                    ' 3.1b  01/04/2011
                     ' initialize the session variables set in nextpage
                     Session.Add("prevUserIndex", 0)
 
@@ -91,19 +90,16 @@ Public Class SelectUser
                     End If
                     [Global].DebugCode = 304
                     LbMaxRecords.Text = StringConst.MAX_RECORDS & " "
-                    ' to change(1.9.3) 11 apr09
                     ' search all
                     If Session("searchField") = "0" Or Session("userName") Is Nothing Then
                         ' A search-all request or a missing user name gets a generic heading, and
                         ' the page-size selector is hidden.
                         LbUserwith.Text = StringConst.Result_Found
-                        ' Bug 4795
                         LbMaxRecords.Visible = False
                         ddlMaxRecords.Visible = False
                     Else
                         LbUserwith.Text = StringConst.USER_WITH & ": " & Session("userName")
                     End If
-                    'to change (1.9.3) 11 apr09
                     Session("nextUserIndex") = nextIndex
                     Session("prevUserIndex") = previndex
 
@@ -118,10 +114,9 @@ Public Class SelectUser
                             ' ThreadAbortException.
                             RedirectPage = True
                         ElseIf mySearchUserList.Count = 0 Then
-                            'bug 3374,3.0, LabelResultCount.invisible=true in default.aspx
-                            'Bug 3388 , formatting the display message
+                            ' LabelResultCount.invisible=true in default.aspx
+                            ' Formatting the display message
                             LbUserwith.Text = String.Format(StringConst.NO_RECORD_FOUND, Session("userName"))
-                            ' Bug 4795
                             DisableControls()
                             IsSearchUserListEmpty = True
                         Else
@@ -143,11 +138,9 @@ Public Class SelectUser
                             ' results at page size 10 give 1 - 10, and 7 results give 1 - 7.
                             initialNo.Value = 1
 
-                            'Bug 4535
                             If (mySearchUserList.Count) > CInt(ddlMaxRecords.SelectedItem.Text) Then
                                 lastNo.Value = ddlMaxRecords.SelectedItem.Text
                             Else
-                                'Jan 07 remove Ceiling()
                                 lastNo.Value = mySearchUserList.Count.ToString()
                             End If
 
@@ -173,7 +166,6 @@ Public Class SelectUser
                 ' Rethrown after logging; the Finally block still redirects or signs out.
                 Throw
             Finally
-                'Bug 4053
                 If RedirectPage = True Then
                     Session.Add("contactRef", mySearchUserList(0).ContactRef)
                     Response.Redirect("Status.aspx")
@@ -238,13 +230,11 @@ Public Class SelectUser
 
             Dim mySearchUserList As PSCMSearchContactList = CType(Session("searchUserList"), PSCMSearchContactList)
 
-            'Bug 4535
             If CInt(initialNo.Value) - CInt(ddlMaxRecords.SelectedValue) <= 1 Then
                 initialNo.Value = 1
             Else
                 initialNo.Value = CInt(initialNo.Value) - CInt(ddlMaxRecords.SelectedValue)
             End If
-            'Jan 07 remove Ceiling()
             If mySearchUserList.Count = CDbl(lastNo.Value) Then
                 lastNo.Value = CInt(lastNo.Value) - (mySearchUserList.Count - (CInt(ddlMaxRecords.SelectedValue) * (dgUsers.PageCount - 1)))
             Else
@@ -258,8 +248,6 @@ Public Class SelectUser
 
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
         Try
-            'Jan 07 remove Ceiling()
-            'Bug 4535
             Dim mySearchUserList As PSCMSearchContactList = CType(Session("searchUserList"), PSCMSearchContactList)
 
             ' Clamps the last shown record to the list count. For example, 20 + 10 against 23
@@ -291,13 +279,11 @@ Public Class SelectUser
     End Sub 'd1lmaxrecords_selectedindexchanged
 
     'Function to re-bind datagrid (in current page) & set session variables
-    ' Bug 3.1i b  01/04/2011
     ' Change Datagrid settings when use pagination(prev button next button) and Resultperpage dropdownlist
     ' the main concept is that the old page and new page must intersects int the new page
 
     Private Sub SearchRecordPage(ByVal currentindex As Integer)
 
-        ' Bug 3.1i b  01/04/2011
         ' Change Datagrid settings when use pagination(prev button next button) and Resultperpage dropdownlist
         ' the main concept is that the old page and new page must intersects int the new page
         Const function_Name As String = "Default.SearchRecordPage"
@@ -379,7 +365,6 @@ Public Class SelectUser
     End Sub 'SearchRecordPage
 
     ' Function to disable controls when search user list is Nothing or contains zero 
-    ' Bug 4795
     Private Sub DisableControls()
         LbMaxRecords.Enabled = False
         ddlMaxRecords.Enabled = False
