@@ -65,7 +65,7 @@ Public Class login
         End Try
     End Sub
     Private Sub btnSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
-        Dim bl As Boolean = False
+        Dim IsLogin As Boolean = False
         Try
             If (Not (Application.Item("DomainCtrl") = "NULL")) Then
                 Dim myldapAuth As New PresenceWeb.FORMAuthentication.LDAP_AUTH
@@ -93,7 +93,7 @@ Public Class login
                     strEncrypt = FormsAuthentication.Encrypt(myTicket)
                     myCookie = New HttpCookie(System.Web.Security.FormsAuthentication.FormsCookieName, strEncrypt)
                     Response.Cookies.Add(myCookie)
-                    bl = True
+                    IsLogin = True
                     Dim mycookie2 As HttpCookie = New HttpCookie("LoginInfo")
                     mycookie2.Expires = Now.AddYears(1)
                     mycookie2.Values.Item("uName") = tbUserID.Text
@@ -115,7 +115,7 @@ Public Class login
         Catch ex As Exception
             MyPSCMObj.LogWrite(PSCM.PSCMLogLevels.pscmLogLowLevelError, [Global].DebugCode, StringConst.MID_LOGIN, ex.Message)
         Finally
-            If bl = True Then
+            If IsLogin = True Then
                 Response.Redirect("default.aspx")
             End If
         End Try
