@@ -50,7 +50,7 @@ Public Class LDAP_AUTH
     End Function
 
     Public Function GetDomainCtrl() As String
-        Dim libuff As Integer
+        Dim bufptr As Integer
         Dim entriesread, totalentries As Integer
         Dim ptr As IntPtr
         Dim buf As SERVER_INFO_101
@@ -63,13 +63,13 @@ Public Class LDAP_AUTH
             domainctrl = "NULL"
             prefmaxlen = -1
             level = 101
-            status = NetServerEnum(0, level, libuff, prefmaxlen, entriesread, totalentries, SV_TYPE_DOMAIN_CTRL, Nothing, 0)
+            status = NetServerEnum(0, level, bufptr, prefmaxlen, entriesread, totalentries, SV_TYPE_DOMAIN_CTRL, Nothing, 0)
             If (status = 0) Then
-                Dim bufstart As Integer = libuff
+                Dim bufstart As Integer = bufptr
                 For i = 0 To entriesread - 1
-                    ptr = New IntPtr(libuff)
+                    ptr = New IntPtr(bufptr)
                     buf = CType(Marshal.PtrToStructure(ptr, GetType(SERVER_INFO_101)), SERVER_INFO_101)
-                    libuff = libuff + Len(buf)
+                    bufptr = bufptr + Len(buf)
                     domainctrl = (buf.Name)
                 Next
                 NetApiBufferFree(bufstart)
