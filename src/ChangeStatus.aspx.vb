@@ -87,7 +87,7 @@ Public Class ChangeStatus
         'Contact status and subconnectionstatus(if user has connections with other clients) 
         'popupated in the dropdown
 
-        'XferPage boolean is used to decide whether the user is to be transferred to Login Page 
+        'GoForward is used to decide whether the user is to be transferred to Login Page 
         'or the page is to be processed.
 
         If Not IsPostBack Then
@@ -95,7 +95,6 @@ Public Class ChangeStatus
             ' it through view state.
             btnSubmit.Text = StringConst.SUBMIT
             Dim DoLogout As Boolean
-            Dim XferPage As Integer = 0 '1 then corresp to Login.aspx, 2 corres to Logout.aspx
             Dim GoForward As Boolean = True
             DoLogout = False
             LbSubmitError.Visible = False
@@ -254,7 +253,7 @@ Public Class ChangeStatus
             Finally
                 'if doLogout = True then only it is SignOut at server, clean up HttpContext.Current
                 'and transfer page flow to logout.aspx which gracefully disposes of user preferences object,
-                're-initialize Application objects e.g. XferPage = 2 corresponds to Logout.aspx
+                're-initialize Application objects
                 If DoLogout Then
                     'it's an app logout. Go to server root logon page (remember GoForward was set false)
                     Server.Transfer("logout.aspx")
