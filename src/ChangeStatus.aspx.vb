@@ -273,8 +273,8 @@ Public Class ChangeStatus
 #Region "SetControls Method"
     ''' <summary>
     ''' SetControls enables, fills and colours the expiry date, expiry time, alternate number and
-    ''' notes fields for one status. Each field is driven by its flag: "78" empties and disables the
-    ''' field, "82" enables and fills it, and any other value also enables and fills it. The hidden
+    ''' notes fields for one status. Each field is driven by its flag: 78 empties and disables the
+    ''' field, 82 enables and fills it, and any other value also enables and fills it. The hidden
     ''' fields carry the mode to the page as N, R or O, and only the R branches colour the matching
     ''' marker text black.
     ''' </summary>
@@ -287,7 +287,7 @@ Public Class ChangeStatus
         'visible but non-editable(82) or visible and editable(79/up for grabs)
 
         'if expired date is either invisible(78) or visible but non-editable (82)
-        If CStr(StatusObjParm.bExpiryDate) = "78" Then
+        If StatusObjParm.bExpiryDate = 78 Then
             tbExpiryDayMonth.Enabled = False
             tbExpiryMonthDay.Enabled = False
             tbExpiryYear.Enabled = False
@@ -299,7 +299,7 @@ Public Class ChangeStatus
             tbExpiryMonthDay.BackColor = Drawing.Color.LightGray
             tbExpiryYear.BackColor = Drawing.Color.LightGray
             Emptydate.Style.Add("color", "white")
-        ElseIf CStr(StatusObjParm.bExpiryDate) = "82" Then
+        ElseIf StatusObjParm.bExpiryDate = 82 Then
             tbExpiryDayMonth.Enabled = True
             tbExpiryMonthDay.Enabled = True
             tbExpiryYear.Enabled = True
@@ -352,7 +352,7 @@ Public Class ChangeStatus
         End If
 
         'if expired time is invisible or visible but non-editable
-        If CStr(StatusObjParm.bExpiryTime) = "78" Then
+        If StatusObjParm.bExpiryTime = 78 Then
             tbExpiryTimeHr.Enabled = False
             tbExpiryTimeHr.Text = ""
             tbExpiryTimeMin.Enabled = False
@@ -362,7 +362,7 @@ Public Class ChangeStatus
             tbExpiryTimeMin.BackColor = System.Drawing.Color.LightGray
             Emptytime.Style.Add("color", "white")
             'if expirytime is up for grabs or visible and editable
-        ElseIf CStr(StatusObjParm.bExpiryTime) = "82" Then
+        ElseIf StatusObjParm.bExpiryTime = 82 Then
             tbExpiryTimeHr.Enabled = True
             tbExpiryTimeMin.Enabled = True
             ' With no stored expiry time, the current hour and minute are pre-filled. An empty
@@ -397,13 +397,13 @@ Public Class ChangeStatus
         End If
 
         'if alternate number is invisible or visible but non-editable
-        If CStr(StatusObjParm.bDefaultContactNo) = "78" Then
+        If StatusObjParm.bDefaultContactNo = 78 Then
             tbAltenateNo.Enabled = False
             tbAltenateNo.Text = ""
             hvAlterNo.Value = "N"
             tbAltenateNo.BackColor = System.Drawing.Color.LightGray
             AlterNo.Style.Add("color", "white")
-        ElseIf CStr(StatusObjParm.bDefaultContactNo) = "82" Then
+        ElseIf StatusObjParm.bDefaultContactNo = 82 Then
             tbAltenateNo.Enabled = True
             tbAltenateNo.Text = StatusObjParm.AlternateNumber
             hvAlterNo.Value = "R"
@@ -418,13 +418,13 @@ Public Class ChangeStatus
         End If
 
         'if notes is invisible, visible but non-editable
-        If CStr(StatusObjParm.bAllowFFT) = "78" Then
+        If StatusObjParm.bAllowFFT = 78 Then
             txtNotes.Disabled = True
             txtNotes.Value = ""
             hvNotes1.Value = "N"
             txtNotes.Style.Add("BACKGROUND-COLOR", "lightgrey")
             Notes.Style.Add("color", "white")
-        ElseIf CStr(StatusObjParm.bAllowFFT) = "82" Then
+        ElseIf StatusObjParm.bAllowFFT = 82 Then
             txtNotes.Disabled = False
             txtNotes.Style.Add("BACKGROUND-COLOR", "white")
             txtNotes.Value = StatusObjParm.Notes
